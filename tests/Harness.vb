@@ -43,6 +43,29 @@ Public Module Harness
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Browses both sides and expands "All Public Folders".</summary>
+    Public Function BrowseBoth(ByVal oSite As SharePoint.Site) As frmMain
+        Dim fMain As frmMain = ShowMain()
+        BrowseSite(fMain, StartSite(oSite))
+        fMain.btnExBrowse.PerformClick()
+        fMain.treeExPublicFolder.Nodes(0).Expand()
+        Return fMain
+    End Function
+
+    Public Sub Check(ByVal fMain As frmMain, ByVal sFolder As String, ByVal bChecked As Boolean)
+        fMain.treeExPublicFolder.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = sFolder).Checked = bChecked
+    End Sub
+
+    ''' <summary>Browses both sides, checks these folders below "All Public Folders" and clicks the migrate button.</summary>
+    Public Function Migrate(ByVal oSite As SharePoint.Site, ParamArray sFolders() As String) As frmMain
+        Dim fMain As frmMain = BrowseBoth(oSite)
+        For Each sFolder As String In sFolders
+            Check(fMain, sFolder, True)
+        Next
+        fMain.btnMigrate.PerformClick()
+        Return fMain
+    End Function
+
     Public Function Texts(ByVal tnParent As TreeNode) As String
         Return String.Join("|", tnParent.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
     End Function
