@@ -66,6 +66,11 @@ Public Module Harness
         Return fMain
     End Function
 
+    ''' <summary>What the program has written to Log.txt beside itself.</summary>
+    Public Function ReadLog() As String
+        Return File.ReadAllText(Path.Combine(Path.GetDirectoryName(GetType(frmMain).Assembly.Location), "Log.txt"))
+    End Function
+
     Public Function Texts(ByVal tnParent As TreeNode) As String
         Return String.Join("|", tnParent.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
     End Function

@@ -50,7 +50,7 @@ Public Class MigrateMailTests
         UseStore("<Folder Name='Archive' DefaultItemType='0'><MailItem Subject='" & sSubject & "' To='Team' SenderName='Ann Lee'/></Folder>")
         Migrate(oSite, "Archive").Dispose()
         Assert.Empty(oSite.Lists("Archive").Items)
-        Dim sLog As String = File.ReadAllText(Path.Combine(Path.GetDirectoryName(GetType(frmMain).Assembly.Location), "Log.txt"))
+        Dim sLog As String = ReadLog()
         Assert.Contains(sSubject & ".msg will not be uploaded", sLog)
         Assert.False(File.Exists(Path.Combine(Path.GetTempPath(), sSubject & ".msg")))
     End Sub

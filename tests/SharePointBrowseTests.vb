@@ -1,5 +1,3 @@
-Imports System.IO
-
 Public Class SharePointBrowseTests
 
     <Fact>
@@ -13,7 +11,7 @@ Public Class SharePointBrowseTests
             Assert.Equal(1, fMain.treeSP.Nodes.Count)
             Assert.Equal("team", fMain.treeSP.Nodes(0).Text)
             Assert.Equal("Shared Documents|Lists", Texts(fMain.treeSP.Nodes(0)))
-            Dim sLog As String = File.ReadAllText(Path.Combine(Path.GetDirectoryName(GetType(frmMain).Assembly.Location), "Log.txt"))
+            Dim sLog As String = ReadLog()
             Assert.Contains("SetSPParentNodes Retrieving Sharepoint Folders", sLog)
         End Using
     End Sub
