@@ -71,9 +71,9 @@ Public Class frmMain
             ' Mail and post folders are kept apart because they are copied as files, in the second
             ' pass.
             If f.DefaultItemType = Outlook.OlItemType.olMailItem Or f.DefaultItemType = Outlook.OlItemType.olPostItem Then
-                alCheckedExMailFolders.Add(s)
+                If Not alCheckedExMailFolders.Contains(s) Then alCheckedExMailFolders.Add(s)
             Else
-                alCheckedExFolders.Add(s)
+                If Not alCheckedExFolders.Contains(s) Then alCheckedExFolders.Add(s)
             End If
         ElseIf e.Node.Checked = False Then
             If f.DefaultItemType = Outlook.OlItemType.olMailItem Or f.DefaultItemType = Outlook.OlItemType.olPostItem Then
@@ -87,8 +87,8 @@ Public Class frmMain
 
     Private Sub treeExPublicFolder_AfterCollapse(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles treeExPublicFolder.AfterCollapse
         ' Children are dropped and a placeholder restored, so the next expand reads Outlook again.
-        ' Collapsing the root rebuilds the whole tree, and the rebuilt nodes are unchecked while
-        ' the checked-folder lists keep their entries.
+        ' Collapsing the root rebuilds the whole tree. The checked-folder lists keep their entries,
+        ' and AfterExpand checks their nodes again.
         e.Node.Nodes.Clear()
         e.Node.Nodes.Add("")
         If e.Node.Text = "All Public Folders" Then
@@ -143,6 +143,11 @@ Public Class frmMain
                 ' before adding real children.
                 If F.Folders.Item(nRootCount).Folders.Count > 0 Then
                     e.Node.Nodes.Item(nRootCount - 1).Nodes.Add("")
+                End If
+                ' A folder still in the checked-folder lists after a collapse is shown checked.
+                Dim sKey As String = e.Node.Nodes.Item(nRootCount - 1).FullPath.Replace("All Public Folders", "").Replace("\", "/")
+                If alCheckedExFolders.Contains(sKey) Or alCheckedExMailFolders.Contains(sKey) Then
+                    e.Node.Nodes.Item(nRootCount - 1).Checked = True
                 End If
 
                 Application.DoEvents()
@@ -301,11 +306,11 @@ Public Class frmMain
                 "<Field Name=""DueDate"">" & _
                 Format$(oItem.DueDate, "yyyy-MM-ddTHH:mm:ssZ") & "</Field>" & _
                 "<Field Name=""Status"">" & _
-                oItem.Status & "</Field>" & _
+                Choose(oItem.Status + 1, "Not Started", "In Progress", "Completed", "Waiting on someone else", "Deferred") & "</Field>" & _
                 "<Field Name=""Priority"">" & _
                 oItem.SchedulePlusPriority & "</Field>" & _
                 "<Field Name=""PercentComplete"">" & _
-                oItem.PercentComplete & "</Field>" & _
+                XmlConvert.ToString(oItem.PercentComplete / 100) & "</Field>" & _
                 "<Field Name=""Author"">" & _
                 HTMLEncode(oItem.Owner, False) & "</Field>" & _
                 "</Method>"
@@ -536,10 +541,11 @@ Public Class frmMain
                 Catch eCreateList As Exception
                     ' Could not get the list, create it
                     Try
-                        ' Creation errors are swallowed, and the column setup below runs either
-                        ' way.
+                        ' A creation error is reported and the folder is skipped.
                         Dim sReturned As XmlNode = wfLists.AddList(sParentSiteName, "", 101)
                     Catch eCreateLibrary As Exception
+                        MessageBox.Show("Error while creating library " & sParentSiteName & ". Error returned was " & eCreateLibrary.Message & vbCrLf & eCreateLibrary.StackTrace, PROJECT_CAPTION, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        Continue For
                     End Try
                     Dim xListNode As XmlNode = xmlContacts.CreateNode(XmlNodeType.Element, "List", "")
                     Dim xTitle As XmlAttribute = CType(xmlContacts.CreateNode(XmlNodeType.Attribute, "Title", ""), XmlAttribute)
@@ -577,7 +583,7 @@ Public Class frmMain
                         xBatch.SetAttribute("RootFolder", "")
                         ' FSObjType 1 makes the new item a folder, and BaseName gives its path
                         ' relative to the library root.
-                        xBatch.InnerXml = "<Method ID=""1"" Cmd=""New""><Field Name=""ID"">New</Field><Field Name=""FSObjType"">1</Field><Field Name=""BaseName"">" & sSubFolder & "</Field></Method>"
+                        xBatch.InnerXml = "<Method ID=""1"" Cmd=""New""><Field Name=""ID"">New</Field><Field Name=""FSObjType"">1</Field><Field Name=""BaseName"">" & System.Security.SecurityElement.Escape(sSubFolder) & "</Field></Method>"
                         Dim x As XmlNode = wfLists.UpdateListItems(sParentSiteName, xBatch)
                         Try
                             ' The guard stops at the last element, so sFolders(nLoop + 1) stays in
@@ -609,21 +615,24 @@ Public Class frmMain
                     Dim xMatchesXML As XmlNode = xmlContacts.CreateNode(XmlNodeType.Element, "QueryOptions", "")
                     ' Limits listings to the target folder, such as "Sales/Inbox/Archive", so
                     ' duplicate names are counted per folder.
-                    xMatchesXML.InnerXml = "<Folder>" & sFinalPath & "</Folder>"
+                    xMatchesXML.InnerXml = "<Folder>" & System.Security.SecurityElement.Escape(sFinalPath) & "</Folder>"
                     Dim xXMLNodeReturned As XmlNode
 
                     ' Repeats the call only while it fails with exactly "The operation has timed
-                    ' out", with no limit on attempts. Any other exception ends the loop, and
-                    ' xXMLNodeReturned keeps whatever it held before.
+                    ' out", up to three attempts. Any other exception, or a third timeout, is
+                    ' reported and the item is skipped.
+                    Dim nAttempts As Integer = 0
                     While True
                         Try
                             xXMLNodeReturned = wfLists.GetListItems(sParentSiteName, Nothing, Nothing, Nothing, Nothing, xMatchesXML)
                             Exit While
                         Catch ex As Exception
-                            If ex.Message = "The operation has timed out" Then
+                            nAttempts = nAttempts + 1
+                            If ex.Message = "The operation has timed out" And nAttempts < 3 Then
 
                             Else
-                                Exit While
+                                MessageBox.Show("Error while reading folder " & sFinalPath & ". Error returned was " & ex.Message & vbCrLf & ex.StackTrace, PROJECT_CAPTION, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                Continue For
                             End If
                         End Try
                     End While
@@ -683,19 +692,23 @@ Public Class frmMain
                     sbMain.Refresh()
                     Dim xMainXMLDoc As New XmlDocument
                     Dim xQuery As XmlNode = xMainXMLDoc.CreateNode(XmlNodeType.Element, "Query", "")
-                    ' Contains matches the name anywhere in FileLeafRef. The same Folder option as
-                    ' above restricts the search, and only the first ID found below is used.
-                    xQuery.InnerXml = "<Where><Contains><FieldRef Name='FileLeafRef'/><Value Type='Text'>" & sSubject & ".msg</Value></Contains></Where>"
+                    ' Eq matches the whole name in FileLeafRef. The same Folder option as above
+                    ' restricts the search, and only the first ID found below is used.
+                    xQuery.InnerXml = "<Where><Eq><FieldRef Name='FileLeafRef'/><Value Type='Text'>" & sSubject & ".msg</Value></Eq></Where>"
                     Dim sFieldID As String = ""
+                    ' Same retry rule as above; on a failure the uploaded file keeps no properties.
+                    nAttempts = 0
                     While True
                         Try
                             xXMLNodeReturned = wfLists.GetListItems(sParentSiteName, Nothing, xQuery, Nothing, Nothing, xMatchesXML)
                             Exit While
                         Catch ex As Exception
-                            If ex.Message = "The operation has timed out" Then
+                            nAttempts = nAttempts + 1
+                            If ex.Message = "The operation has timed out" And nAttempts < 3 Then
 
                             Else
-                                Exit While
+                                MessageBox.Show("Error while reading folder " & sFinalPath & ". Error returned was " & ex.Message & vbCrLf & ex.StackTrace, PROJECT_CAPTION, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                Continue For
                             End If
                         End Try
                     End While
@@ -720,18 +733,18 @@ Public Class frmMain
                     ' other item type leaves the batch with no Method.
                     If TypeOf oItem Is Outlook.MailItem Then
                         xBatch.InnerXml = "<Method ID=""1"" Cmd=""Update""><Field Name=""ID"">" & sFieldID & "</Field>" & _
-                             "<Field Name=""FileRef"">" & txtSPURL.Text & "/" & sFinalPath & "/" & sSubject & ".msg" & "</Field>" & _
+                             "<Field Name=""FileRef"">" & System.Security.SecurityElement.Escape(txtSPURL.Text & "/" & sFinalPath & "/" & sSubject & ".msg") & "</Field>" & _
                              "<Field Name=""Bcc"">" & System.Security.SecurityElement.Escape(oItem.BCC) & "</Field>" & _
                              "<Field Name=""Cc"">" & System.Security.SecurityElement.Escape(oItem.CC) & "</Field>" & _
-                             "<Field Name=""From"">" & Replace(oItem.SenderName, "<", "&lt;").Replace(">", "&gt;") & "</Field>" & _
-                             "<Field Name=""To"">" & Replace(oItem.To, "<", "&lt;").Replace(">", "&gt;") & "</Field>" & _
+                             "<Field Name=""From"">" & System.Security.SecurityElement.Escape(oItem.SenderName) & "</Field>" & _
+                             "<Field Name=""To"">" & System.Security.SecurityElement.Escape(oItem.To) & "</Field>" & _
                              "<Field Name=""Received"">" & Format$(oItem.ReceivedTime, "yyyy-MM-ddTHH:mm:ssZ") & "</Field>" & _
                              "<Field Name=""Sent"">" & Format$(oItem.SentOn, "yyyy-MM-ddTHH:mm:ssZ") & "</Field>" & _
                              "<Field Name=""Subject0"">" & HTMLEncode(oItem.subject, False) & "</Field>" & _
                              "</Method>"
                     ElseIf TypeOf oItem Is Outlook.PostItem Then
                         xBatch.InnerXml = "<Method ID=""1"" Cmd=""Update""><Field Name=""ID"">" & sFieldID & "</Field>" & _
-                             "<Field Name=""FileRef"">" & txtSPURL.Text & "/" & sFinalPath & "/" & sSubject & ".msg" & "</Field>" & _
+                             "<Field Name=""FileRef"">" & System.Security.SecurityElement.Escape(txtSPURL.Text & "/" & sFinalPath & "/" & sSubject & ".msg") & "</Field>" & _
                              "<Field Name=""Bcc""></Field>" & _
                              "<Field Name=""Cc""></Field>" & _
                              "<Field Name=""From"">" & System.Security.SecurityElement.Escape(oItem.SenderName) & "</Field>" & _
@@ -741,14 +754,16 @@ Public Class frmMain
                              "<Field Name=""Subject0"">" & HTMLEncode(oItem.subject, False) & "</Field>" & _
                              "</Method>"
                     End If
-                    ' Same retry rule as above: only the exact timeout message repeats the update.
+                    ' Only the exact timeout message repeats the update, up to three attempts.
+                    nAttempts = 0
                     While True
                         Try
                             Dim xRes As XmlNode
                             xRes = wfLists.UpdateListItems(sParentSiteName, xBatch)
                             Exit While
                         Catch ex As Exception
-                            If ex.Message = "The operation has timed out" Then
+                            nAttempts = nAttempts + 1
+                            If ex.Message = "The operation has timed out" And nAttempts < 3 Then
 
                             Else
                                 Exit While
@@ -893,9 +908,9 @@ Public Class frmMain
     Private Function UploadFile(ByVal Source As String, ByVal Destination As String) As String
         Dim sResult As String = ""
         Try
-            ' Spaces become %20 and "#" is dropped, so ".../Sales/Q1 Plan.msg" becomes
-            ' ".../Sales/Q1%20Plan.msg".
-            Destination = HTMLEncode(Destination, True)
+            ' "#" is dropped and what a URL can't hold is percent-encoded, so
+            ' ".../Sales/Q1 Plan.msg" becomes ".../Sales/Q1%20Plan.msg".
+            Destination = Uri.EscapeUriString(Replace(Destination, Chr(35), ""))
             Dim xml As Object
             Dim fileStream As ADODB.Stream
             ' The request is synchronous and passes only the user name and password; txtSPDomain
@@ -909,6 +924,7 @@ Public Class frmMain
             fileStream.LoadFromFile((Source))
             xml.open("PUT", Destination, False, txtSPUser.Text, txtSPPassword.Text)
             xml.send((fileStream.Read))
+            fileStream.Close()
             If xml.responseText = "" Then
                 sResult = Destination
             Else
@@ -922,13 +938,18 @@ Public Class frmMain
     End Function
 
     ''' <summary>
-    ''' Escapes &amp;, ", &lt; and &gt; and maps characters 160 to 255 to named entities. When
-    ''' EncodeSpace is set, spaces become %20, and "#" is removed in every case.
+    ''' Escapes &amp;, ", &lt; and &gt; and maps characters 160 to 255 to numeric character
+    ''' references, which XML accepts. When EncodeSpace is set, spaces become %20, and "#" is
+    ''' removed in every case.
     ''' </summary>
     Private Function HTMLEncode(ByVal strToEncode As String, ByVal EncodeSpace As Boolean) As String
         Dim sRes As String
 
         sRes = strToEncode
+
+        ' Before the character references below are added, as each holds one.
+        'remove the # character
+        sRes = Replace(sRes, Chr(35), "")
 
         'replace non standard characters with their HTML entities
         sRes = Replace(sRes, Chr(38), "&amp;")
@@ -938,112 +959,109 @@ Public Class frmMain
         sRes = Replace(sRes, Chr(60), "&lt;")
         sRes = Replace(sRes, Chr(62), "&gt;")
 
-        sRes = Replace(sRes, Chr(160), "&nbsp;")
-        sRes = Replace(sRes, ChrW(161), "&iexcl;")
-        sRes = Replace(sRes, ChrW(162), "&cent;")
-        sRes = Replace(sRes, ChrW(163), "&pound;")
-        sRes = Replace(sRes, ChrW(164), "&curren;")
-        sRes = Replace(sRes, ChrW(165), "&yen;")
-        sRes = Replace(sRes, ChrW(166), "&brvbar; or &brkbar;")
-        sRes = Replace(sRes, ChrW(167), "&sect;")
-        sRes = Replace(sRes, ChrW(168), "&uml; or &die;")
-        sRes = Replace(sRes, ChrW(169), "&copy;")
-        sRes = Replace(sRes, ChrW(170), "&ordf;")
-        sRes = Replace(sRes, ChrW(171), "&laquo;")
-        sRes = Replace(sRes, ChrW(172), "&not")
-        sRes = Replace(sRes, ChrW(173), "&shy;")
-        sRes = Replace(sRes, ChrW(174), "&reg;")
-        sRes = Replace(sRes, ChrW(175), "&macr; or &hibar;")
-        sRes = Replace(sRes, ChrW(176), "&deg;")
-        sRes = Replace(sRes, ChrW(177), "&plusmn;")
-        sRes = Replace(sRes, ChrW(178), "&sup2;")
-        sRes = Replace(sRes, ChrW(179), "&sup3;")
-        sRes = Replace(sRes, ChrW(180), "&acute;")
-        sRes = Replace(sRes, ChrW(181), "&micro;")
-        sRes = Replace(sRes, ChrW(182), "&para;")
-        sRes = Replace(sRes, ChrW(183), "&middot;")
-        sRes = Replace(sRes, ChrW(184), "&cedil;")
-        sRes = Replace(sRes, ChrW(185), "&sup1;")
-        sRes = Replace(sRes, ChrW(186), "&ordm;")
-        sRes = Replace(sRes, ChrW(187), "&raquo;")
-        sRes = Replace(sRes, ChrW(188), "&frac14;")
-        sRes = Replace(sRes, ChrW(189), "&frac12;")
-        sRes = Replace(sRes, ChrW(190), "&frac34;")
-        sRes = Replace(sRes, ChrW(191), "&iquest;")
+        sRes = Replace(sRes, Chr(160), "&#160;")
+        sRes = Replace(sRes, ChrW(161), "&#161;")
+        sRes = Replace(sRes, ChrW(162), "&#162;")
+        sRes = Replace(sRes, ChrW(163), "&#163;")
+        sRes = Replace(sRes, ChrW(164), "&#164;")
+        sRes = Replace(sRes, ChrW(165), "&#165;")
+        sRes = Replace(sRes, ChrW(166), "&#166;")
+        sRes = Replace(sRes, ChrW(167), "&#167;")
+        sRes = Replace(sRes, ChrW(168), "&#168;")
+        sRes = Replace(sRes, ChrW(169), "&#169;")
+        sRes = Replace(sRes, ChrW(170), "&#170;")
+        sRes = Replace(sRes, ChrW(171), "&#171;")
+        sRes = Replace(sRes, ChrW(172), "&#172;")
+        sRes = Replace(sRes, ChrW(173), "&#173;")
+        sRes = Replace(sRes, ChrW(174), "&#174;")
+        sRes = Replace(sRes, ChrW(175), "&#175;")
+        sRes = Replace(sRes, ChrW(176), "&#176;")
+        sRes = Replace(sRes, ChrW(177), "&#177;")
+        sRes = Replace(sRes, ChrW(178), "&#178;")
+        sRes = Replace(sRes, ChrW(179), "&#179;")
+        sRes = Replace(sRes, ChrW(180), "&#180;")
+        sRes = Replace(sRes, ChrW(181), "&#181;")
+        sRes = Replace(sRes, ChrW(182), "&#182;")
+        sRes = Replace(sRes, ChrW(183), "&#183;")
+        sRes = Replace(sRes, ChrW(184), "&#184;")
+        sRes = Replace(sRes, ChrW(185), "&#185;")
+        sRes = Replace(sRes, ChrW(186), "&#186;")
+        sRes = Replace(sRes, ChrW(187), "&#187;")
+        sRes = Replace(sRes, ChrW(188), "&#188;")
+        sRes = Replace(sRes, ChrW(189), "&#189;")
+        sRes = Replace(sRes, ChrW(190), "&#190;")
+        sRes = Replace(sRes, ChrW(191), "&#191;")
 
-        sRes = Replace(sRes, ChrW(192), "&Agrave;")
-        sRes = Replace(sRes, ChrW(193), "&Aacute;")
-        sRes = Replace(sRes, ChrW(194), "&Acirc;")
-        sRes = Replace(sRes, ChrW(195), "&Atilde;")
-        sRes = Replace(sRes, ChrW(196), "&Auml;")
-        sRes = Replace(sRes, ChrW(197), "&Aring;")
-        sRes = Replace(sRes, ChrW(198), "&AElig;")
-        sRes = Replace(sRes, ChrW(199), "&Ccedil;")
-        sRes = Replace(sRes, ChrW(200), "&Egrave;")
-        sRes = Replace(sRes, ChrW(201), "&Eacute;")
-        sRes = Replace(sRes, ChrW(202), "&Ecirc;")
-        sRes = Replace(sRes, ChrW(203), "&Euml;")
-        sRes = Replace(sRes, ChrW(204), "&Igrave;")
-        sRes = Replace(sRes, ChrW(205), "&Iacute;")
-        sRes = Replace(sRes, ChrW(206), "&Icirc;")
-        sRes = Replace(sRes, ChrW(207), "&Iuml;")
-        sRes = Replace(sRes, ChrW(208), "&ETH;")
-        sRes = Replace(sRes, ChrW(209), "&Ntilde;")
-        sRes = Replace(sRes, ChrW(210), "&Ograve;")
-        sRes = Replace(sRes, ChrW(211), "&Oacute;")
-        sRes = Replace(sRes, ChrW(212), "&Ocirc;")
-        sRes = Replace(sRes, ChrW(213), "&Otilde;")
-        sRes = Replace(sRes, ChrW(214), "&Ouml;")
-        sRes = Replace(sRes, ChrW(215), "&times;")
-        sRes = Replace(sRes, ChrW(216), "&Oslash;")
-        sRes = Replace(sRes, ChrW(217), "&Ugrave;")
-        sRes = Replace(sRes, ChrW(218), "&Uacute;")
-        sRes = Replace(sRes, ChrW(219), "&Ucirc;")
-        sRes = Replace(sRes, ChrW(220), "&Uuml;")
-        sRes = Replace(sRes, ChrW(221), "&Yacute;")
-        sRes = Replace(sRes, ChrW(222), "&THORN;")
-        sRes = Replace(sRes, ChrW(223), "&szlig;")
+        sRes = Replace(sRes, ChrW(192), "&#192;")
+        sRes = Replace(sRes, ChrW(193), "&#193;")
+        sRes = Replace(sRes, ChrW(194), "&#194;")
+        sRes = Replace(sRes, ChrW(195), "&#195;")
+        sRes = Replace(sRes, ChrW(196), "&#196;")
+        sRes = Replace(sRes, ChrW(197), "&#197;")
+        sRes = Replace(sRes, ChrW(198), "&#198;")
+        sRes = Replace(sRes, ChrW(199), "&#199;")
+        sRes = Replace(sRes, ChrW(200), "&#200;")
+        sRes = Replace(sRes, ChrW(201), "&#201;")
+        sRes = Replace(sRes, ChrW(202), "&#202;")
+        sRes = Replace(sRes, ChrW(203), "&#203;")
+        sRes = Replace(sRes, ChrW(204), "&#204;")
+        sRes = Replace(sRes, ChrW(205), "&#205;")
+        sRes = Replace(sRes, ChrW(206), "&#206;")
+        sRes = Replace(sRes, ChrW(207), "&#207;")
+        sRes = Replace(sRes, ChrW(208), "&#208;")
+        sRes = Replace(sRes, ChrW(209), "&#209;")
+        sRes = Replace(sRes, ChrW(210), "&#210;")
+        sRes = Replace(sRes, ChrW(211), "&#211;")
+        sRes = Replace(sRes, ChrW(212), "&#212;")
+        sRes = Replace(sRes, ChrW(213), "&#213;")
+        sRes = Replace(sRes, ChrW(214), "&#214;")
+        sRes = Replace(sRes, ChrW(215), "&#215;")
+        sRes = Replace(sRes, ChrW(216), "&#216;")
+        sRes = Replace(sRes, ChrW(217), "&#217;")
+        sRes = Replace(sRes, ChrW(218), "&#218;")
+        sRes = Replace(sRes, ChrW(219), "&#219;")
+        sRes = Replace(sRes, ChrW(220), "&#220;")
+        sRes = Replace(sRes, ChrW(221), "&#221;")
+        sRes = Replace(sRes, ChrW(222), "&#222;")
+        sRes = Replace(sRes, ChrW(223), "&#223;")
 
-        sRes = Replace(sRes, ChrW(224), "&agrave;")
-        sRes = Replace(sRes, ChrW(225), "&aacute;")
-        sRes = Replace(sRes, ChrW(226), "&acirc;")
-        sRes = Replace(sRes, ChrW(227), "&atilde;")
-        sRes = Replace(sRes, ChrW(228), "&auml;")
-        sRes = Replace(sRes, ChrW(229), "&aring;")
-        sRes = Replace(sRes, ChrW(230), "&aelig;")
-        sRes = Replace(sRes, ChrW(231), "&ccedil;")
-        sRes = Replace(sRes, ChrW(232), "&egrave;")
-        sRes = Replace(sRes, ChrW(233), "&eacute;")
-        sRes = Replace(sRes, ChrW(234), "&ecirc;")
-        sRes = Replace(sRes, ChrW(235), "&euml;")
-        sRes = Replace(sRes, ChrW(236), "&igrave;")
-        sRes = Replace(sRes, ChrW(237), "&iacute;")
-        sRes = Replace(sRes, ChrW(238), "&icirc;")
-        sRes = Replace(sRes, ChrW(239), "&iuml;")
-        sRes = Replace(sRes, ChrW(240), "&eth;")
-        sRes = Replace(sRes, ChrW(241), "&ntilde;")
-        sRes = Replace(sRes, ChrW(242), "&ograve;")
-        sRes = Replace(sRes, ChrW(243), "&oacute;")
-        sRes = Replace(sRes, ChrW(244), "&ocirc;")
-        sRes = Replace(sRes, ChrW(245), "&otilde;")
-        sRes = Replace(sRes, ChrW(246), "&ouml;")
-        sRes = Replace(sRes, ChrW(247), "&divide;")
-        sRes = Replace(sRes, ChrW(248), "&oslash;")
-        sRes = Replace(sRes, ChrW(249), "&ugrave;")
-        sRes = Replace(sRes, ChrW(250), "&uacute;")
-        sRes = Replace(sRes, ChrW(251), "&ucirc;")
-        sRes = Replace(sRes, ChrW(252), "&uuml;")
-        sRes = Replace(sRes, ChrW(253), "&yacute;")
-        sRes = Replace(sRes, ChrW(254), "&thorn;")
-        sRes = Replace(sRes, ChrW(255), "&yuml;")
+        sRes = Replace(sRes, ChrW(224), "&#224;")
+        sRes = Replace(sRes, ChrW(225), "&#225;")
+        sRes = Replace(sRes, ChrW(226), "&#226;")
+        sRes = Replace(sRes, ChrW(227), "&#227;")
+        sRes = Replace(sRes, ChrW(228), "&#228;")
+        sRes = Replace(sRes, ChrW(229), "&#229;")
+        sRes = Replace(sRes, ChrW(230), "&#230;")
+        sRes = Replace(sRes, ChrW(231), "&#231;")
+        sRes = Replace(sRes, ChrW(232), "&#232;")
+        sRes = Replace(sRes, ChrW(233), "&#233;")
+        sRes = Replace(sRes, ChrW(234), "&#234;")
+        sRes = Replace(sRes, ChrW(235), "&#235;")
+        sRes = Replace(sRes, ChrW(236), "&#236;")
+        sRes = Replace(sRes, ChrW(237), "&#237;")
+        sRes = Replace(sRes, ChrW(238), "&#238;")
+        sRes = Replace(sRes, ChrW(239), "&#239;")
+        sRes = Replace(sRes, ChrW(240), "&#240;")
+        sRes = Replace(sRes, ChrW(241), "&#241;")
+        sRes = Replace(sRes, ChrW(242), "&#242;")
+        sRes = Replace(sRes, ChrW(243), "&#243;")
+        sRes = Replace(sRes, ChrW(244), "&#244;")
+        sRes = Replace(sRes, ChrW(245), "&#245;")
+        sRes = Replace(sRes, ChrW(246), "&#246;")
+        sRes = Replace(sRes, ChrW(247), "&#247;")
+        sRes = Replace(sRes, ChrW(248), "&#248;")
+        sRes = Replace(sRes, ChrW(249), "&#249;")
+        sRes = Replace(sRes, ChrW(250), "&#250;")
+        sRes = Replace(sRes, ChrW(251), "&#251;")
+        sRes = Replace(sRes, ChrW(252), "&#252;")
+        sRes = Replace(sRes, ChrW(253), "&#253;")
+        sRes = Replace(sRes, ChrW(254), "&#254;")
+        sRes = Replace(sRes, ChrW(255), "&#255;")
 
         If EncodeSpace Then
             'convert spaces
             sRes = Replace(sRes, Chr(32), "%20")
         End If
-
-        'remove the # character
-        sRes = Replace(sRes, Chr(35), "")
 
         HTMLEncode = sRes
 

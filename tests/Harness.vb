@@ -52,8 +52,13 @@ Public Module Harness
         Return fMain
     End Function
 
+    ''' <summary>The node of this folder below "All Public Folders".</summary>
+    Public Function Node(ByVal fMain As frmMain, ByVal sFolder As String) As TreeNode
+        Return fMain.treeExPublicFolder.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = sFolder)
+    End Function
+
     Public Sub Check(ByVal fMain As frmMain, ByVal sFolder As String, ByVal bChecked As Boolean)
-        fMain.treeExPublicFolder.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = sFolder).Checked = bChecked
+        Node(fMain, sFolder).Checked = bChecked
     End Sub
 
     ''' <summary>Browses both sides, checks these folders below "All Public Folders" and clicks the migrate button.</summary>

@@ -31,7 +31,7 @@ Public Class MigrateListsTests
         Assert.Equal("R&D <team> ""x""", dTask("Title"))
         Assert.Equal("2026-03-02T08:00:00Z", dTask("StartDate"))
         Assert.Equal("2026-03-09T17:30:00Z", dTask("DueDate"))
-        Assert.Equal({"1", "High", "50", "Bob Stone"}, {dTask("Status"), dTask("Priority"), dTask("PercentComplete"), dTask("Author")})
+        Assert.Equal({"In Progress", "High", "0.5", "Bob Stone"}, {dTask("Status"), dTask("Priority"), dTask("PercentComplete"), dTask("Author")})
         Assert.Equal("Book a room", oTasks.Items(1).Fields("Title"))
 
         Dim oEvents As SharePoint.SPList = oSite.Lists("Events")
@@ -61,6 +61,10 @@ Public Class MigrateListsTests
             Check(fMain, "Work", True)
             Check(fMain, "Events", True)
             Check(fMain, "Events", False)
+            fMain.treeExPublicFolder.Nodes(0).Collapse()
+            fMain.treeExPublicFolder.Nodes(0).Expand()
+            Assert.Equal({True, False}, {Node(fMain, "Work").Checked, Node(fMain, "Events").Checked})
+            Check(fMain, "Work", True)
             fMain.btnMigrate.PerformClick()
         End Using
         Assert.Equal({"Work"}, oSite.Lists.Keys)

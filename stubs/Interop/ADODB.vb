@@ -24,6 +24,10 @@ Namespace ADODB
         Public Function Read() As Byte()
             Return bData
         End Function
+
+        Public Sub Close()
+            bData = Nothing
+        End Sub
     End Class
 
 End Namespace

@@ -141,14 +141,16 @@ Public Class Site
 
     ''' <summary>
     ''' The rows in the folder that the QueryOptions name (the list's root where none is given),
-    ''' and where a Query is given, only those whose FileLeafRef contains its value.
+    ''' and where a Query is given, only those whose FileLeafRef equals its value (Eq) or holds it
+    ''' (Contains).
     ''' </summary>
     Private Function GetListItems(ByVal oList As SPList, ByVal xCall As XElement) As XElement
         Dim xFolder As XElement = Named(xCall, "Folder").FirstOrDefault()
         Dim sFolder As String = If(xFolder Is Nothing, "", (xFolder.Value & "/").Substring(oList.Title.Length + 1).TrimEnd("/"c))
-        Dim xContains As XElement = Named(xCall, "Value").FirstOrDefault()
+        Dim xValue As XElement = Named(xCall, "Value").FirstOrDefault()
         Dim xRows As List(Of XElement) = (From oItem In oList.Items
-                    Where oItem.Folder = sFolder AndAlso (xContains Is Nothing OrElse (oItem.Fields.ContainsKey("FileLeafRef") AndAlso oItem.Fields("FileLeafRef").Contains(xContains.Value)))
+                    Where oItem.Folder = sFolder AndAlso (xValue Is Nothing OrElse (oItem.Fields.ContainsKey("FileLeafRef") AndAlso
+                        If(xValue.Parent.Name.LocalName = "Eq", oItem.Fields("FileLeafRef") = xValue.Value, oItem.Fields("FileLeafRef").Contains(xValue.Value))))
                     Select Row(oItem)).ToList()
         Return <listitems><rs:data ItemCount=<%= xRows.Count %>><%= xRows %></rs:data></listitems>
     End Function
