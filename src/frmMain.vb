@@ -179,17 +179,16 @@ Public Class frmMain
         psProgress.progress = -1
         sbMain.Refresh()
         Dim sParentNode As String = e.Node.FullPath
-        Dim sNameWithotSitePrefix As String
-        Dim sTemp As String = sTextToRemove
-        Dim sTempArr As String() = sTemp.Split("/")
+        Dim sNameWithoutSitePrefix As String
+        Dim sSitePathParts As String() = sTextToRemove.Split("/")
         ' "/sites/team/" splits into "", "sites", "team", "", so Length - 2 picks "team", the root
         ' node text. Removing "team\" from a FullPath such as "team\Shared Documents" leaves the
         ' path below the site.
-        Dim sPrefix As String = sTempArr((sTemp.Split("/").Length - 2))
-        sNameWithotSitePrefix = sParentNode.Replace(sPrefix & "\", "")
-        sNameWithotSitePrefix = sNameWithotSitePrefix.Replace("\", "/")
+        Dim sPrefix As String = sSitePathParts(sSitePathParts.Length - 2)
+        sNameWithoutSitePrefix = sParentNode.Replace(sPrefix & "\", "")
+        sNameWithoutSitePrefix = sNameWithoutSitePrefix.Replace("\", "/")
 
-        Dim sNameXW As String
+        Dim sNameBelowNode As String
         Dim dt As DataTable = ds.Tables(0)
 
         For nRowCounter As Integer = 0 To dt.Rows.Count - 1
@@ -201,21 +200,21 @@ Public Class frmMain
             ' "/sites/team/Shared Documents/Forms/AllItems.aspx" becomes "Forms/AllItems.aspx".
             ' Rows outside this path keep their leading slash, so IndexOf returns 0 and they are
             ' skipped.
-            sNameXW = dt.Rows(nRowCounter).Item(0).ToString.Replace(sTextToRemove & sNameWithotSitePrefix & "/", "")
-            If sNameXW.IndexOf("/") > 0 Then
+            sNameBelowNode = dt.Rows(nRowCounter).Item(0).ToString.Replace(sTextToRemove & sNameWithoutSitePrefix & "/", "")
+            If sNameBelowNode.IndexOf("/") > 0 Then
                 ' Takes the segment that follows the node path: "Forms" in the example above.
-                Dim sNodeName As String = dt.Rows(nRowCounter).Item(0).ToString.Replace(sTextToRemove & sNameWithotSitePrefix, "").Substring(1, sNameXW.IndexOf("/"))
+                Dim sNodeName As String = dt.Rows(nRowCounter).Item(0).ToString.Replace(sTextToRemove & sNameWithoutSitePrefix, "").Substring(1, sNameBelowNode.IndexOf("/"))
                 ' For a nested path such as "Shared Documents/Forms", the row's first segment is
                 ' compared with the part before the last slash. The two are equal only when the
                 ' node sits two levels below the site.
-                If sNameWithotSitePrefix.Contains("/") Then
-                    If dt.Rows(nRowCounter).Item(0).ToString.Replace(sTextToRemove, "").Substring(0, dt.Rows(nRowCounter).Item(0).ToString.Replace(sTextToRemove, "").IndexOf("/")) = sNameWithotSitePrefix.Substring(0, sNameWithotSitePrefix.LastIndexOf("/")) Then
+                If sNameWithoutSitePrefix.Contains("/") Then
+                    If dt.Rows(nRowCounter).Item(0).ToString.Replace(sTextToRemove, "").Substring(0, dt.Rows(nRowCounter).Item(0).ToString.Replace(sTextToRemove, "").IndexOf("/")) = sNameWithoutSitePrefix.Substring(0, sNameWithoutSitePrefix.LastIndexOf("/")) Then
                         e.Node.Nodes.Add(sNodeName, sNodeName)
                         e.Node.Nodes.Item(e.Node.Nodes.Count - 1).ImageIndex = 0
                         e.Node.Nodes.Item(e.Node.Nodes.Count - 1).Nodes.Add("")
                     End If
                 Else
-                    If dt.Rows(nRowCounter).Item(0).ToString.Replace(sTextToRemove, "").Substring(0, dt.Rows(nRowCounter).Item(0).ToString.Replace(sTextToRemove, "").IndexOf("/")) = sNameWithotSitePrefix Then
+                    If dt.Rows(nRowCounter).Item(0).ToString.Replace(sTextToRemove, "").Substring(0, dt.Rows(nRowCounter).Item(0).ToString.Replace(sTextToRemove, "").IndexOf("/")) = sNameWithoutSitePrefix Then
                         e.Node.Nodes.Add(sNodeName, sNodeName)
                         e.Node.Nodes.Item(e.Node.Nodes.Count - 1).ImageIndex = 0
                         e.Node.Nodes.Item(e.Node.Nodes.Count - 1).Nodes.Add("")
