@@ -31,7 +31,7 @@ Public Class frmMain
     Dim psProgress As ProgressStatus
 #End Region
 
-#Region "Brose Button Events"
+#Region "Browse Button Events"
     Private Sub btnExBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExBrowse.Click
         GetExParentNodes()
     End Sub
@@ -678,7 +678,7 @@ Public Class frmMain
 
                     ' A name of 128 characters or more including ".msg" (a subject of 124 or more)
                     ' is logged and not uploaded.
-                    If (sSubject & ".msg").ToString.Length >= 128 Then
+                    If (sSubject & ".msg").Length >= 128 Then
                         WriteLog("Upload File", sSubject & ".msg will not be uploaded as it exceeds the max limit of 128 characters file length by SP.")
                     Else
                         UploadFile(My.Computer.FileSystem.SpecialDirectories.Temp & "\" & sSubject & ".msg", txtSPURL.Text & "/" & sFinalPath & "/" & sSubject & ".msg")
@@ -826,7 +826,7 @@ Public Class frmMain
 
         sTextToRemove = "/"
         For nSiteRootPath As Integer = 0 To (sSharepointSites.Length - 1)
-            If sSharepointSites(nSiteRootPath).Trim = "_vti_bin".Trim Then
+            If sSharepointSites(nSiteRootPath).Trim = "_vti_bin" Then
                 For nSiteNode As Integer = 3 To nSiteRootPath - 1
                     sTextToRemove = sTextToRemove & sSharepointSites(nSiteNode) & "/"
                 Next
@@ -920,9 +920,9 @@ Public Class frmMain
             ' The stream must be binary before LoadFromFile, so that Read returns the raw bytes of
             ' the file.
             fileStream.Type = ADODB.StreamTypeEnum.adTypeBinary
-            fileStream.LoadFromFile((Source))
+            fileStream.LoadFromFile(Source)
             xml.open("PUT", Destination, False, txtSPUser.Text, txtSPPassword.Text)
-            xml.send((fileStream.Read))
+            xml.send(fileStream.Read)
             fileStream.Close()
             If xml.responseText = "" Then
                 sResult = Destination
