@@ -531,7 +531,7 @@ Public Class frmMain
                     sParentSiteName = oFolder.Name
                 End If
 
-                Dim xmlContacts As New XmlDocument
+                Dim xmlLibrary As New XmlDocument
                 Dim xListReturned As XmlNode
                 Try
                     xListReturned = wfLists.GetList(sParentSiteName)
@@ -546,10 +546,10 @@ Public Class frmMain
                         MessageBox.Show("Error while creating library " & sParentSiteName & ". Error returned was " & eCreateLibrary.Message & vbCrLf & eCreateLibrary.StackTrace, PROJECT_CAPTION, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Continue For
                     End Try
-                    Dim xListNode As XmlNode = xmlContacts.CreateNode(XmlNodeType.Element, "List", "")
-                    Dim xTitle As XmlAttribute = CType(xmlContacts.CreateNode(XmlNodeType.Attribute, "Title", ""), XmlAttribute)
-                    Dim xDesc As XmlAttribute = CType(xmlContacts.CreateNode(XmlNodeType.Attribute, "Description", ""), XmlAttribute)
-                    Dim xFields As XmlNode = xmlContacts.CreateNode(XmlNodeType.Element, "Fields", "")
+                    Dim xListNode As XmlNode = xmlLibrary.CreateNode(XmlNodeType.Element, "List", "")
+                    Dim xTitle As XmlAttribute = CType(xmlLibrary.CreateNode(XmlNodeType.Attribute, "Title", ""), XmlAttribute)
+                    Dim xDesc As XmlAttribute = CType(xmlLibrary.CreateNode(XmlNodeType.Attribute, "Description", ""), XmlAttribute)
+                    Dim xFields As XmlNode = xmlLibrary.CreateNode(XmlNodeType.Element, "Fields", "")
                     xTitle.Value = sParentSiteName
                     xDesc.Value = ""
                     xListNode.Attributes.Append(xTitle)
@@ -576,7 +576,7 @@ Public Class frmMain
                     ' and then "Inbox/Archive". Afterwards sSubFolder holds the full relative path
                     ' used for queries and uploads.
                     For nLoop As Integer = 2 To sFolders.Length - 1
-                        Dim xBatch As XmlElement = xmlContacts.CreateElement("Batch")
+                        Dim xBatch As XmlElement = xmlLibrary.CreateElement("Batch")
                         xBatch.SetAttribute("OnError", "Continue")
                         xBatch.SetAttribute("ListVersion", "1")
                         xBatch.SetAttribute("RootFolder", "")
@@ -610,8 +610,8 @@ Public Class frmMain
                         sFinalPath = sParentSiteName & "/" & sSubFolder
                     End If
 
-                    xmlContacts = New XmlDocument()
-                    Dim xMatchesXML As XmlNode = xmlContacts.CreateNode(XmlNodeType.Element, "QueryOptions", "")
+                    xmlLibrary = New XmlDocument()
+                    Dim xMatchesXML As XmlNode = xmlLibrary.CreateNode(XmlNodeType.Element, "QueryOptions", "")
                     ' Limits listings to the target folder, such as "Sales/Inbox/Archive", so
                     ' duplicate names are counted per folder.
                     xMatchesXML.InnerXml = "<Folder>" & System.Security.SecurityElement.Escape(sFinalPath) & "</Folder>"
