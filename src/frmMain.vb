@@ -583,7 +583,7 @@ Public Class frmMain
                         ' FSObjType 1 makes the new item a folder, and BaseName gives its path
                         ' relative to the library root.
                         xBatch.InnerXml = "<Method ID=""1"" Cmd=""New""><Field Name=""ID"">New</Field><Field Name=""FSObjType"">1</Field><Field Name=""BaseName"">" & System.Security.SecurityElement.Escape(sSubFolder) & "</Field></Method>"
-                        Dim x As XmlNode = wfLists.UpdateListItems(sParentSiteName, xBatch)
+                        wfLists.UpdateListItems(sParentSiteName, xBatch)
                         Try
                             ' The guard stops at the last element, so sFolders(nLoop + 1) stays in
                             ' range.
